@@ -310,7 +310,7 @@ Public Class mFrmSK5033
             Call .CntHP.mcntHP_Init()
 
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
-            .CntHP.mcntHP_NAME(1) = gstrName
+            .CntHP.mcntHP_NAME(1) = gstrIni名称
             .CntHP.mcntHP_NAME(2) = gstrVER
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
             .CntHP.mcntHP_NAME(4) = Format(gintIni店舗, "####0")
@@ -427,6 +427,8 @@ Public Class mFrmSK5033
 
             ' Blocks until the range form closes.
             .ShowDialog()
+            ' Mono does not close a disabled form.
+            Me.Enabled = True
             Me.Close()
         End With
     End Sub
@@ -456,7 +458,7 @@ Public Class mFrmSK5033
     ''' <summary>
     ''' Reads the screen definition from the application folder, always as Shift_JIS. A missing file
     ''' is replaced by the defaults and then parsed. A failure to read or parse shows message 90 and
-    ''' closes the form during Load.
+    ''' ends the program, like the other start failures in Load.
     ''' </summary>
     Private Sub subXml_画面定義_Read()
 
@@ -469,7 +471,7 @@ Public Class mFrmSK5033
                 Me.mXml画面定義 = DirectCast(serializer.Deserialize(xoReader), XmlData)
                 xoReader.Close()
                 ' Parsing runs inside the Try, so a malformed field also ends in message 90 and
-                ' Close.
+                ' End.
                 Call subXml_to_項目Data()
             Catch err As Exception
                 With gobjCommDB
@@ -478,7 +480,7 @@ Public Class mFrmSK5033
                     End If
                 End With
                 xoReader.Close()
-                Close()
+                End
             End Try
         Else
             Call subXML_NoFile()
@@ -862,7 +864,7 @@ Public Class mFrmSK5033
             Call .CntHP.mcntHP_Disp()
 
             ' The date box starts at today.
-            .txt年月日From.Text = Format(Now, "yyyy/MM/dd")
+            .txt日付From.Text = Format(Now, "yyyy/MM/dd")
             .txt店舗From.Focus()
 
         End With
@@ -877,7 +879,7 @@ Public Class mFrmSK5033
                 If .gudt項目Data(1).mintFlag = 1 Then
                     .txt店舗From.Focus()
                 Else
-                    .txt年月日From.Focus()
+                    .txt日付From.Focus()
                     Call .Sub店舗自由選択()
                 End If
             Else
