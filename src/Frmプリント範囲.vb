@@ -84,6 +84,11 @@ Public Class Frmプリント範囲
     Private mrbn(3, 8) As RadioButton
     Private mchk(2, 8) As CheckBox
     Private mobjKisetu As New ClsKisetu
+    '開始時の値(中止で戻す)
+    Private mstrFrom初期値(24) As String
+    Private mstrTo初期値(24) As String
+    ''' <summary>入力エラーのボックス(先頭が最後のエラー)</summary>
+    Private mcolERR As New List(Of NnsTextBox.NnsTextBox)
 #End Region
 
 #Region "コンストラクタ"
@@ -120,8 +125,14 @@ Public Class Frmプリント範囲
     End Sub
 
     Private Sub Frmプリント範囲_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        Dim intI As Integer
+
         RaiseEvent Frmプリント範囲_ShownGo()
         RaiseEvent Frmプリント範囲_Disp_New_Go()
+        For intI = 1 To 24
+            mstrFrom初期値(intI) = mtxtFrom(intI).Text
+            mstrTo初期値(intI) = mtxtTo(intI).Text
+        Next
     End Sub
 
     ''' <summary>
@@ -142,7 +153,13 @@ Public Class Frmプリント範囲
         RaiseEvent Frmプリント範囲_Got(CInt(CType(sender, Control).Tag))
     End Sub
 
+    ''' <summary>
+    ''' 中止中でなければ入力をチェックしてから Lost を上げる。
+    ''' </summary>
     Private Sub txt_Leave(ByVal sender As Object, ByVal e As EventArgs)
+        If TypeOf sender Is NnsTextBox.NnsTextBox And mblnChk_Cancel = False Then
+            Call sub入力チェック(CType(sender, NnsTextBox.NnsTextBox))
+        End If
         RaiseEvent Frmプリント範囲_Lost(CInt(CType(sender, Control).Tag))
     End Sub
 
@@ -193,11 +210,88 @@ Public Class Frmプリント範囲
     ''' <summary>
     ''' 使えるキーだけ呼び出し元へ知らせる。
     ''' </summary>
+    ''' <summary>
+    ''' 使えるキーだけ処理する。中止(3)以外は入力中のボックスを先にチェックする。
+    ''' 3 中止と 13 担当者はこの画面で行い、どのキーも呼び出し元へ知らせる。
+    ''' </summary>
     Private Sub subFkey_Out(ByVal intKey As Integer)
         If Fkey(intKey) = False Then
             Exit Sub
         End If
+        If intKey <> 3 And TypeOf Me.ActiveControl Is NnsTextBox.NnsTextBox Then
+            Call sub入力チェック(CType(Me.ActiveControl, NnsTextBox.NnsTextBox))
+        End If
+        Select Case intKey
+            Case 3
+                Call sub中止()
+            Case 13
+                Call sub担当者変更()
+        End Select
         RaiseEvent Frmプリント範囲_Out(intKey)
+    End Sub
+
+    ''' <summary>
+    ''' 中止: ボックス・一覧・ラジオ・チェックを開始時の値に戻し、エラーを消す。
+    ''' 戻す間の Lost ではチェックしない。
+    ''' </summary>
+    Private Sub sub中止()
+        Dim intI As Integer
+        Dim intN As Integer
+
+        mblnChk_Cancel = True
+        For intI = 1 To 24
+            mtxtFrom(intI).Text = mstrFrom初期値(intI)
+            mtxtTo(intI).Text = mstrTo初期値(intI)
+        Next
+        For Each cnt一覧 As Cnt自由選択 In {gFrm店舗選択, gFrm部門選択, gFrm仕入選択, gFrmメーカー選択, gFrm季節選択}
+            cnt一覧.subList_Clear()
+        Next
+        For intI = 1 To 3
+            For intN = 1 To 8
+                mrbn(intI, intN).Checked = False
+            Next
+            mrbn(intI, 1).Checked = gudtラジオボックス項目Data(intI).mblnchkNm1_Chk
+        Next
+        For intI = 1 To 2
+            For intN = 1 To 8
+                mchk(intI, intN).Checked = False
+            Next
+            mchk(intI, 1).Checked = gudtチェックボックス項目Data(intI).mblnchkNm1_Chk
+        Next
+        mcolERR.Clear()
+        mblnERR_On = False
+        CntFP.mcntFPstrMsg = ""
+        CntFP.cntsubFP_Disp(5)
+        Me.SelectNextControl(Nothing, True, True, True, True)
+        mblnChk_Cancel = False
+    End Sub
+
+    ''' <summary>
+    ''' 担当者(Shift+F1): コードを聞き、担当者マスタにあればヘッダーと glngIni担当者 に入れる。
+    ''' 無いときはメッセージを出して元のままにする。
+    ''' </summary>
+    Private Sub sub担当者変更()
+        Dim strCd As String
+        Dim lngCd As Long
+
+        strCd = InputBox("担当者コードを入力してください。", "担当者", Format(glngIni担当者, "00000"))
+        If strCd = "" Then
+            Exit Sub
+        End If
+        gobjTanto.mintKaisya = gintIni会社
+        If Long.TryParse(strCd, lngCd) Then
+            gobjTanto.mlngCd = lngCd
+            If gobjTanto.fnc担当者_Check() = True Then
+                glngIni担当者 = lngCd
+                CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
+                CntHP.mcntHP_Disp()
+                Exit Sub
+            End If
+        End If
+        If gobjCommDB.FncGET_MSG(30, 30) = True Then
+            CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1
+            CntFP.cntsubFP_Disp(5)
+        End If
     End Sub
 
     ''' <summary>
@@ -211,6 +305,58 @@ Public Class Frmプリント範囲
         Next
         Call CntFP.cntsubFP_Disp(1)
     End Sub
+#End Region
+
+#Region "入力チェック"
+    ''' <summary>
+    ''' ボックスをチェックし、エラーなら mblnERR_On を立てて項目のメッセージ(Memo1)を出す。
+    ''' 直ればエラーから外し、残りのエラーが無ければメッセージを消す。
+    ''' </summary>
+    Private Sub sub入力チェック(ByVal txt As NnsTextBox.NnsTextBox)
+        If fnc入力チェック(txt) = True Then
+            If mcolERR.Remove(txt) = False Then
+                Exit Sub
+            End If
+        Else
+            mcolERR.Remove(txt)
+            mcolERR.Insert(0, txt)
+        End If
+        mblnERR_On = (mcolERR.Count > 0)
+        CntFP.mcntFPstrMsg = ""
+        If mblnERR_On Then
+            CntFP.mcntFPstrMsg = gudt項目Data(CInt(mcolERR(0).Tag)).mstrMemo1.Trim
+        End If
+        CntFP.cntsubFP_Disp(5)
+    End Sub
+
+    ''' <summary>
+    ''' 日付(Note 2)は yyyymmdd か yyyy/MM/dd を受けて yyyy/MM/dd で表示し、yyyymmdd が InitFrom～InitTo か見る。
+    ''' 数字は空でなく NnsMaxByte 桁までで InitFrom～InitTo か見る。品番(16)は NnsMaxByte バイトまで。
+    ''' </summary>
+    Private Function fnc入力チェック(ByVal txt As NnsTextBox.NnsTextBox) As Boolean
+        Dim intI As Integer = CInt(txt.Tag)
+        Dim datDate As Date
+        Dim lngValue As Long
+
+        With gudt項目Data(intI)
+            Select Case txt.mintNnsType
+                Case 0
+                    Return Encoding.GetEncoding("Shift_JIS").GetByteCount(txt.Text) <= .mintNnsMaxByte
+                Case 2
+                    If Date.TryParseExact(txt.Text, {"yyyyMMdd", "yyyy/MM/dd"}, Nothing, Globalization.DateTimeStyles.None, datDate) = False Then
+                        Return False
+                    End If
+                    txt.Text = Format(datDate, "yyyy/MM/dd")
+                    lngValue = CLng(Format(datDate, "yyyyMMdd"))
+                Case Else
+                    If txt.Text = "" Or txt.Text.Length > .mintNnsMaxByte Or Not txt.Text.All(AddressOf Char.IsDigit) Then
+                        Return False
+                    End If
+                    lngValue = CLng(txt.Text)
+            End Select
+            Return lngValue >= .mlngInitFrom And lngValue <= .mlngInitTo
+        End With
+    End Function
 #End Region
 
 #Region "自由選択"
@@ -286,7 +432,14 @@ Public Class Frmプリント範囲
                 If intI = 16 Then
                     mtxtFrom(intI).Text = .mstrInitFrom.Trim
                     mtxtTo(intI).Text = .mstrInitTo
+                ElseIf .mintNoteFlag = 2 Then
+                    mtxtFrom(intI).mintNnsType = 2
+                    mtxtTo(intI).mintNnsType = 2
                 Else
+                    mtxtFrom(intI).mintNnsType = 1
+                    mtxtTo(intI).mintNnsType = 1
+                    mtxtFrom(intI).MaxLength = Math.Max(.mintNnsMaxByte, 1)
+                    mtxtTo(intI).MaxLength = Math.Max(.mintNnsMaxByte, 1)
                     mtxtFrom(intI).Text = CStr(.mlngInitFrom)
                     mtxtTo(intI).Text = CStr(.mlngInitTo)
                 End If

@@ -14,6 +14,10 @@ Public Module TestProgram
     Public gcolMsgBox As New List(Of String)
     ''' <summary>保存ダイアログに入れるファイル名(Nothing はキャンセル)</summary>
     Public gstrSaveFile As String
+    ''' <summary>入力ボックスに入れる文字(Nothing はキャンセル)</summary>
+    Public gstrInput As String
+    ''' <summary>そのほかに開いた画面(設定画面など)を操作する</summary>
+    Public gactDialog As Action(Of Form)
 
     Private mblnDB作成済 As Boolean
 
@@ -95,6 +99,9 @@ Public Module TestProgram
 
         Call subGlobal_New()
         gcolMsgBox.Clear()
+        gstrSaveFile = Nothing
+        gstrInput = Nothing
+        gactDialog = Nothing
         thr = New Thread(
             Sub()
                 Dim tmr As New System.Windows.Forms.Timer
@@ -125,10 +132,22 @@ Public Module TestProgram
     End Sub
 
     ''' <summary>
-    ''' キーを押す(フォームの KeyDown を通す)。
+    ''' キーを押す(フォームやボックスの KeyDown を通す)。
     ''' </summary>
-    Public Sub subKey(ByVal frm As Form, ByVal keyData As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {New KeyEventArgs(keyData)})
+    Public Sub subKey(ByVal cnt As Control, ByVal keyData As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cnt, {New KeyEventArgs(keyData)})
+    End Sub
+
+    ''' <summary>
+    ''' 画面定義ファイルの文字を置き換える。
+    ''' </summary>
+    Public Sub subDefinition_Edit(ByVal strOld As String, ByVal strNew As String)
+        Dim strFile As String = gstrStartupPath & "/INI/SK5033_発注進行表.xml"
+        Dim enc As Encoding = Encoding.GetEncoding("Shift_JIS")
+        Dim strXml As String = File.ReadAllText(strFile, enc)
+
+        Assert.Contains(strOld, strXml)
+        File.WriteAllText(strFile, strXml.Replace(strOld, strNew), enc)
     End Sub
 
     ''' <summary>
@@ -215,6 +234,18 @@ Public Module TestProgram
 
         For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
             Select Case frm.GetType().Name
+                Case "Form"
+                    '入力ボックス
+                    For Each cnt As Control In frm.Controls
+                        If TypeOf cnt Is TextBox Then
+                            cnt.Text = gstrInput
+                        End If
+                    Next
+                    For Each cnt As Control In frm.Controls
+                        If TypeOf cnt Is Button AndAlso cnt.Text = If(gstrInput Is Nothing, "Cancel", "OK") Then
+                            CType(cnt, Button).PerformClick()
+                        End If
+                    Next
                 Case "MessageBoxForm"
                     gcolMsgBox.Add(CStr(fncField(frm, "msgbox_text")))
                     frm.Close()
@@ -225,6 +256,10 @@ Public Module TestProgram
                     Else
                         CType(fncField(dlg, "fileNameComboBox"), ComboBox).Text = gstrSaveFile
                         CType(fncField(dlg, "openSaveButton"), Button).PerformClick()
+                    End If
+                Case Else
+                    If gactDialog IsNot Nothing And Not (TypeOf frm Is mFrmSK5033 Or TypeOf frm Is Frmプリント範囲) Then
+                        gactDialog(frm)
                     End If
             End Select
         Next

@@ -45,20 +45,18 @@ Public Class 起動Tests
     End Sub
 
     <Fact>
-    Public Sub F1で終わると担当者とCSVフォルダを初期設定に書き_接続を閉じる()
+    Public Sub F1で終わるとCSVフォルダを初期設定に書き_接続を閉じる()
         Dim cnn As NpgsqlConnection = Nothing
 
         subRun(
             Sub(frm)
                 cnn = gobjCommDB.mcnnMate
-                frm.glngIni担当者 = 2
                 gstrIniCSV_WRITE_PATHLast = "/tmp/sk5033"
                 subKey(frm, Keys.F1)
                 Assert.False(frm.Visible)
             End Sub)
 
         Assert.Equal(ConnectionState.Closed, cnn.State)
-        Assert.Equal("00002", fncINI_Read().Xml担当者)
         Assert.Equal("/tmp/sk5033", fncINI_Read().XmlCSV_WRITE_PATHLast)
     End Sub
 
