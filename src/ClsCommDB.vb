@@ -172,6 +172,7 @@ Public Class ClsCommDB
     Public Function pfcCSV_Write_Item(ByVal strPGMID As String, ByVal blnAppend As Boolean, ByVal strData As String) As Boolean
         Try
             Using xoWriter As New StreamWriter(mstrCSV_Write_File_Name, blnAppend, mencShift_JIS)
+                xoWriter.NewLine = vbCrLf
                 xoWriter.WriteLine(strData)
             End Using
             Return True

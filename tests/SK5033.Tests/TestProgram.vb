@@ -34,7 +34,7 @@ Public Module TestProgram
     ''' </summary>
     Public Sub subDB_New()
         If mblnDB作成済 Then
-            subSQL("TRUNCATE tenpo, bumon, maker, kisetu, tanto, hinban, syohn, hachu, siire")
+            subSQL("TRUNCATE tenpo, bumon, maker, kisetu, tanto, hinban, syohn, hachu, siire; UPDATE systm SET sime = 20")
         Else
             Using cnn As New NpgsqlConnection(gstr接続_TEST.Replace("sk5033_test", "postgres"))
                 cnn.Open()
@@ -55,6 +55,42 @@ Public Module TestProgram
         subINI_Write(gstr接続_TEST)
         File.Delete(gstrStartupPath & "/INI/SK5033_発注進行表.xml")
     End Sub
+
+    ''' <summary>
+    ''' 発注と仕入の明細(締日 20、基準日 2026/12/16 の月度 2026/11/21～12/20)。
+    ''' 1001 は仕入 5001 で答えられ、1002・1003・1004 は答えられず、5002 は発注の無い仕入。
+    ''' 901 は前月の発注残、902 は前月の仕入済み。
+    ''' </summary>
+    Public Sub subData_Set()
+        subSQL("INSERT INTO hinban VALUES (1, 100, 'A-001', 'シャツＡ'), (1, 100, 'A-002', 'シャツＢ'), (1, 200, 'B-001', 'パンツＡ'), (1, 200, 'B-009', 'パンツＺ');" &
+               "INSERT INTO syohn VALUES (1, 1, 4900000000011, 23), (1, 1, 4900000000028, 5);" &
+               "INSERT INTO hachu VALUES" &
+               " (1, 1, 20261101, 1001, 1, 100, 'A-001', 23, 10, 1, 0, 1000, 500, 1100, 550, 10, 20261201, 20261130, 0)," &
+               " (1, 1, 20261101, 1002, 1, 100, 'A-002', 23, 10, 1, 1, 1200, 600, 1320, 660, 5, 20261205, 20261205, 0)," &
+               " (1, 2, 20261105, 1003, 1, 100, 'A-001', 23, 10, 1, 0, 1000, 500, 1100, 550, 6, 20261210, 20261215, 0)," &
+               " (1, 1, 20261102, 1004, 1, 200, 'B-001', 5, 10, 2, 0, 3000, 1500, 3300, 1650, 7, 20261203, 20261225, 0)," &
+               " (1, 1, 20261010, 901, 1, 200, 'B-001', 5, 10, 2, 0, 3000, 1500, 3300, 1650, 4, 20261101, 20261101, 0)," &
+               " (1, 1, 20261012, 902, 1, 200, 'B-001', 5, 10, 2, 0, 3000, 1500, 3300, 1650, 2, 20261105, 20261105, 20261120);" &
+               "INSERT INTO siire VALUES" &
+               " (1, 1, 20261210, 5001, 1, 4900000000011, 100, 'A-001', 10, 1, 20261101, 1001, 1000, 500, 8)," &
+               " (1, 1, 20261212, 5002, 1, 4900000000028, 200, 'B-009', 10, 1, 0, 0, 2000, 900, 3);")
+    End Sub
+
+    ''' <summary>
+    ''' 基準日とアイテムを入れて出力キーを押す。
+    ''' </summary>
+    Public Sub subOut(ByVal frm As Frmプリント範囲, ByVal keyData As Keys, Optional ByVal str基準日 As String = "2026/12/16", Optional ByVal strアイテム As String = "10")
+        frm.txt日付From.Text = str基準日
+        frm.txt部門From.Text = strアイテム
+        subKey(frm, keyData)
+    End Sub
+
+    ''' <summary>
+    ''' 統合した行の値(列名)を並び順に。
+    ''' </summary>
+    Public Function fncMain(ByVal strCol As String) As Object()
+        Return gdtbMain.Rows.Cast(Of DataRow).Select(Function(row) row(strCol)).ToArray()
+    End Function
 
     Public Sub subSQL(ByVal strSQL As String)
         Using cnn As New NpgsqlConnection(gstr接続_TEST)
