@@ -14,6 +14,9 @@ Public Class ARControl
     ''' <summary>結び付けるフィールド名</summary>
     Public DataField As String
     Public Text As String = ""
+    Public Alignment As StringAlignment = StringAlignment.Near
+    Public FontSize As Single = 8
+    Public Bold As Boolean
 
     Friend Shared Function FromXml(ByVal xctl As XElement) As ARControl
         Dim ctl As ARControl
@@ -36,6 +39,9 @@ Public Class ARControl
         ctl.Width = CSng(If(CStr(xctl.Attribute("Width")), "0"))
         ctl.Height = CSng(If(CStr(xctl.Attribute("Height")), "0"))
         ctl.Visible = CStr(xctl.Attribute("Visible")) <> "False"
+        ctl.Alignment = CType([Enum].Parse(GetType(StringAlignment), If(CStr(xctl.Attribute("Alignment")), "Near")), StringAlignment)
+        ctl.FontSize = CSng(If(CStr(xctl.Attribute("FontSize")), "8"))
+        ctl.Bold = CStr(xctl.Attribute("Bold")) = "True"
         Return ctl
     End Function
 

@@ -11,6 +11,8 @@ Public Class Section
     ''' <summary>グループヘッダーで改グループを決めるフィールド</summary>
     Public DataField As String
     Public Height As Single
+    ''' <summary>ページごとに先頭へ並べるヘッダー</summary>
+    Public RepeatOnPage As Boolean
     Public BackColor As Color
     Public ReadOnly Controls As New List(Of ARControl)
     Public ReadOnly Bookmarks As New List(Of String)
@@ -40,6 +42,7 @@ Public Class Section
         sec.Name = CStr(xsec.Attribute("Name"))
         sec.DataField = CStr(xsec.Attribute("DataField"))
         sec.Height = CSng(If(CStr(xsec.Attribute("Height")), "0"))
+        sec.RepeatOnPage = CStr(xsec.Attribute("Repeat")) = "OnPage"
         For Each xctl As XElement In xsec.Elements("Control")
             sec.Controls.Add(ARControl.FromXml(xctl))
         Next
