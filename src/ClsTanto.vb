@@ -7,21 +7,13 @@ Public Class ClsTanto
 #Region "変数定義"
     Public mintKaisya As Integer
     Public mlngCd As Long
-    Public mstr担当者_Name As String
 #End Region
 
     ''' <summary>
-    ''' mintKaisya・mlngCd の担当者があれば名称を mstr担当者_Name に入れて True。
+    ''' mintKaisya・mlngCd の担当者がいれば True。
     ''' </summary>
     Public Function fnc担当者_Check() As Boolean
-        Dim row As DataRow = fncRow_get("SELECT name FROM tanto WHERE kaisya = @p0 AND cd = @p1", mintKaisya, mlngCd)
-
-        mstr担当者_Name = ""
-        If row Is Nothing Then
-            Return False
-        End If
-        mstr担当者_Name = CStr(row("name"))
-        Return True
+        Return fncRow_get("SELECT name FROM tanto WHERE kaisya = @p0 AND cd = @p1", mintKaisya, mlngCd) IsNot Nothing
     End Function
 
 End Class

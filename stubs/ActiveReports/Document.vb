@@ -33,7 +33,7 @@ Public Class Document
     Public Const PAGE_WIDTH As Single = 11.69F
     Public Const PAGE_HEIGHT As Single = 8.27F
     ''' <summary>日本語を書くフォント(Debian の fonts-ipafont-gothic)</summary>
-    Public Const FONT_FILE As String = "/usr/share/fonts/opentype/ipafont-gothic/ipag.ttf"
+    Private Const FONT_FILE As String = "/usr/share/fonts/opentype/ipafont-gothic/ipag.ttf"
     Private Const FONT_NAME As String = "IPAGothic"
 
     Public ReadOnly Pages As New List(Of List(Of PageItem))

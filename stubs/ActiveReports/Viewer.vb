@@ -54,7 +54,7 @@ Public Class Viewer
     End Property
 
     ''' <summary>表示中のページ(0 から)</summary>
-    Public Property CurrentPage As Integer
+    Private Property CurrentPage As Integer
         Get
             Return mintPage
         End Get
