@@ -1668,6 +1668,7 @@ Public Class mFrmSK5033
     Private Sub SubMain_仕入(ByRef intS As Integer, ByVal rowS As DataRow)
         Dim intHinKubn2 As Integer
         Dim rowM As DataRow
+        Dim rowSEARCH As DataRow
         Dim intMaker As Integer
 
         intHinKubn2 = CInt(rowS("SHINKUBN"))
@@ -1693,7 +1694,13 @@ Public Class mFrmSK5033
         ' the later sort on HNDATE.
         rowM("TYPE") = 2
 
-        gdtbMain.Rows.Add(rowM)
+        ' One slip answering two orders not fetched gives the same key twice; the quantity is added.
+        rowSEARCH = gdtbMain.Rows.Find(New Object() {rowM("HINKUBN"), rowM("MAKER"), rowM("HINBAN"), 0, 0, 0, rowM("SDATE"), rowM("SDENP"), rowM("SGYO")})
+        If rowSEARCH Is Nothing Then
+            gdtbMain.Rows.Add(rowM)
+        Else
+            rowSEARCH("SKOSU") = CDec(rowSEARCH("SKOSU")) + CDec(rowM("SKOSU"))
+        End If
 
         intS = intS + 1
     End Sub
@@ -2025,6 +2032,7 @@ Public Class mFrmSK5033
                             '
                             gintPrintType = 1
                             fomメニュー.ShowDialog()
+                            fomメニュー.Dispose()
                             fomメニュー = Nothing
 
                         End If
@@ -2054,6 +2062,7 @@ Public Class mFrmSK5033
 
                             gintPrintType = 2
                             fomメニュー.ShowDialog()
+                            fomメニュー.Dispose()
                             fomメニュー = Nothing
 
                             With gobjCommDB
@@ -2097,6 +2106,7 @@ Public Class mFrmSK5033
                                 '
                                 gintPrintType = 3
                                 fomメニュー.ShowDialog()
+                                fomメニュー.Dispose()
                                 fomメニュー = Nothing
 
                             End If

@@ -68,14 +68,18 @@ Public Class 取得Tests
     <Fact>
     Public Sub 二つの仕入が答える発注は先の仕入と組み_残りと発注の無い仕入は仕入だけの行になる()
         subSQL("INSERT INTO siire VALUES (1, 1, 20261215, 5003, 1, 4900000000011, 100, 'A-001', 10, 1, 20261101, 1001, 1000, 500, 2)")
+        ' 一枚の仕入伝票が取得しない二つの発注に答えると、仕入だけの行は一つにまとまる
+        subSQL("INSERT INTO siire VALUES (1, 1, 20261216, 5004, 1, 4900000000011, 100, 'A-001', 10, 1, 20261101, 801, 1000, 500, 3)," &
+               " (1, 1, 20261216, 5004, 2, 4900000000011, 100, 'A-001', 10, 1, 20261102, 802, 1000, 500, 4)")
         subRun(
             Sub(frm)
                 subOut(frm, Keys.F8)
             End Sub)
 
-        Assert.Equal({2, 1, 2, 0, 1, 1}, fncMain("TYPE").Select(Function(o) CInt(o)).ToArray())
-        Assert.Equal({5002, 0, 5003, 5001, 0, 0}, fncMain("SDENP").Select(Function(o) CInt(o)).ToArray())
-        Assert.Equal({1, 1, 1, 0, 1, 1}, fncMain("HINFLAG").Select(Function(o) CInt(o)).ToArray())
+        Assert.Equal({2, 1, 2, 2, 0, 1, 1}, fncMain("TYPE").Select(Function(o) CInt(o)).ToArray())
+        Assert.Equal({5002, 0, 5003, 5004, 5001, 0, 0}, fncMain("SDENP").Select(Function(o) CInt(o)).ToArray())
+        Assert.Equal(7D, gdtbMain.Select("SDENP = 5004")(0)("SKOSU"))
+        Assert.Equal({1, 1, 1, 0, 0, 1, 1}, fncMain("HINFLAG").Select(Function(o) CInt(o)).ToArray())
     End Sub
 
     <Fact>
