@@ -1014,7 +1014,6 @@ Public Class mFrmSK5033
     Private Sub subＣＳＶ書出処理()
         ' Writes the merged table as CSV. Dialog status 0 writes the file; 1, 2 and any other
         ' value show messages 21, 22 and 20.
-        Dim strFilename As String
         Dim intDa_ret As Integer
 
         With gobjCommDB
@@ -1045,7 +1044,6 @@ Public Class mFrmSK5033
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFilename = gobjCommDB.mstrCSV_Write_File_Name
         intDa_ret = gobjCommDB.mintCSV_Write_Status
 
         '①ファイルオープン
@@ -1131,7 +1129,6 @@ Public Class mFrmSK5033
     Private Function fncCSV_Write_Title() As Boolean
 
         Dim strTitle As String
-        Dim strTitle_Work(7) As String
 
         'ヘッダーセット ----------------
         strTitle = ""
@@ -1633,7 +1630,6 @@ Public Class mFrmSK5033
     Private Sub SubMain_発注(ByRef intH As Integer, ByVal rowH As DataRow)
         Dim intHinKubn2 As Integer
         Dim rowM As DataRow
-        Dim intMaker As Integer
 
         intHinKubn2 = CInt(rowH("HHINKUBN"))
         rowM = gdtbMain.NewRow
@@ -1669,7 +1665,6 @@ Public Class mFrmSK5033
         Dim intHinKubn2 As Integer
         Dim rowM As DataRow
         Dim rowSEARCH As DataRow
-        Dim intMaker As Integer
 
         intHinKubn2 = CInt(rowS("SHINKUBN"))
         rowM = gdtbMain.NewRow
@@ -1714,7 +1709,6 @@ Public Class mFrmSK5033
 
         Dim intHinKubn2 As Integer
         Dim rowM As DataRow
-        Dim intMaker As Integer
 
         intHinKubn2 = CInt(RowH("HHINKUBN"))
         rowM = gdtbMain.NewRow
@@ -2223,8 +2217,6 @@ Public Class mFrmSK5033
     ''' From/To range.
     ''' </summary>
     Private Sub sub集計明細_共通項目作成()
-        Dim intI As Integer
-        Dim CntColumn As Integer
 
         With gFrmモニター明細
             If gudt項目Data(1).mintFlag <> 0 Then
@@ -2457,7 +2449,6 @@ Public Class mFrmSK5033
     ''' where only 0 lets the report run. Status 1 shows message 22 and status 2 message 23.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strFilename As String
         Dim intDa_ret As Integer
 
         'タイトル設定
@@ -2475,7 +2466,6 @@ Public Class mFrmSK5033
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFilename = gobjCommDB.mstrCSV_Write_File_Name
         intDa_ret = gobjCommDB.mintCSV_Write_Status
 
         '①ファイルオープン
@@ -2519,20 +2509,11 @@ Public Class mFrmSK5033
 
     Private Function Fncデータ取得実行() As Boolean
 
-        Dim intRet As Integer
-        Dim intKeiko As Integer
-        Dim intI As Integer
-
-        Dim strSQL1 As String
-        Dim strSQL2 As String
-        Dim strSQL3 As String
         Dim strSort As String
-        Dim blnRet As Boolean
         Dim intDate As Integer
         Dim dtbSort As DataTable
         Dim dtvMain As DataView
         Dim rowvMain As DataRowView
-        Dim decap_rate_Work As Decimal
 
         strSort = ""
         Fncデータ取得実行 = True
@@ -2700,19 +2681,10 @@ Public Class mFrmSK5033
     ''' then sorts the table for the merge. Returns False only when a sub-fetch does.
     ''' </summary>
     Private Function Fnc発注データ取得() As Boolean
-        Dim intI As Integer
-        Dim intK As Integer
         Dim strSort As String
         Dim dtbSort As DataTable
         Dim dtvMain As DataView
         Dim rowvMain As DataRowView
-        Dim setlist As IList
-
-        Dim decap_rate_Work As Decimal
-        Dim blnRet As Boolean
-        Dim datBase As Date
-        Dim datSyori As Date
-        Dim intSyori As Integer
 
         Fnc発注データ取得 = True
 
@@ -2755,13 +2727,6 @@ Public Class mFrmSK5033
     ''' slot 26 or 34 according to gintType_S.
     ''' </summary>
     Private Function Fnc発注データ取得_当月() As Boolean
-        Dim intI As Integer
-        Dim intK As Integer
-        Dim intDate As Integer
-        Dim datBase As Date
-        Dim datSyori As Date
-        Dim intSyori As Integer
-        Dim intPrintNo As Integer
 
         Fnc発注データ取得_当月 = True
 
@@ -2820,13 +2785,6 @@ Public Class mFrmSK5033
 
     End Function
     Private Function Fnc発注データ取得_前月() As Boolean
-        Dim intI As Integer
-        Dim intK As Integer
-        Dim intDate As Integer
-        Dim datBase As Date
-        Dim datSyori As Date
-        Dim intSyori As Integer
-        Dim intPrintNo As Integer
 
         Fnc発注データ取得_前月 = True
 
@@ -2890,19 +2848,10 @@ Public Class mFrmSK5033
     End Function
 
     Private Function Fnc仕入データ取得() As Boolean
-        Dim intI As Integer
-        Dim intK As Integer
         Dim strSort As String
         Dim dtbSort As DataTable
         Dim dtvMain As DataView
         Dim rowvMain As DataRowView
-        Dim setlist As IList
-
-        Dim decap_rate_Work As Decimal
-        Dim blnRet As Boolean
-        Dim datBase As Date
-        Dim datSyori As Date
-        Dim intSyori As Integer
 
         Fnc仕入データ取得 = True
 
@@ -2935,13 +2884,6 @@ Public Class mFrmSK5033
     ''' is.
     ''' </summary>
     Private Function Fnc仕入データ取得_Go() As Boolean
-        Dim intI As Integer
-        Dim intK As Integer
-        Dim intDate As Integer
-        Dim datBase As Date
-        Dim datSyori As Date
-        Dim intSyori As Integer
-        Dim intPrintNo As Integer
 
         Fnc仕入データ取得_Go = True
 
@@ -3002,7 +2944,6 @@ Public Class mFrmSK5033
         ' using the week start, period start and closing day. intDate is yyyyMMdd.
         Dim datBase As DateTime
         Dim datBase_Pre As DateTime
-        Dim intBase As Integer
         Dim intBase_Pre As Integer
         Dim strBase As String
 
