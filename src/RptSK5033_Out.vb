@@ -11,10 +11,11 @@ Public Class RptSK5033_Out
     ''' </summary>
     Dim mintI As Integer = 0
     ''' <summary>
+    ''' Detail rows formatted so far; even counts get the grey band.
     ''' Overwritten with 0 in DataInitialize, so the banding always starts on the first row
     ''' regardless of this initial value.
     ''' </summary>
-    Dim i As Integer = 1
+    Dim mintDetailCnt As Integer = 1
     Dim mintGyo As Integer
     Dim mintDataMax As Integer
     ''' <summary>
@@ -22,7 +23,7 @@ Public Class RptSK5033_Out
     ''' called. Rows added later are never fetched, and rows removed later make FetchData index past
     ''' the end.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count
     Dim mintMaxPage As Integer
     Dim mintPage As Integer
     Dim mbln1LinePrint As Boolean
@@ -293,7 +294,7 @@ Public Class RptSK5033_Out
         Call sub検索条件設定処理()
 
         'パラメータフォーム進捗バー初期化
-        gFrmプリント範囲.CntFP.mcntFPintPbar(0) = mintDitailMax
+        gFrmプリント範囲.CntFP.mcntFPintPbar(0) = mintDetailMax
         Me.Fields.Add("PGMID")
         Me.Fields.Add("VER")
         Me.Fields.Add("SEQ")
@@ -320,7 +321,7 @@ Public Class RptSK5033_Out
         Me.Fields.Add("SDENP")
         Me.Fields.Add("HINFLAG")
 
-        i = 0
+        mintDetailCnt = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True                       '#2002/12/05 追加
@@ -339,7 +340,7 @@ Public Class RptSK5033_Out
 
         ' Ends the data once every row of gdtbMain has been fetched. With an empty table, EOF is
         ' set on the first call and no detail rows print.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -499,12 +500,12 @@ Public Class RptSK5033_Out
         Me.Detail.AddBookmark("\品番区分：" & lblHinkubn.Text & "(" & lblHKName.Text & ")\品番：" & lblHHinban.Text & "(" & lblHHinbanNm.Text & ")")
 
         '２行おきにシマシマ背景色を付加する
-        If i Mod 2 = 0 Then
+        If mintDetailCnt Mod 2 = 0 Then
             Me.Detail.BackColor = System.Drawing.Color.Gainsboro
         Else
             Me.Detail.BackColor = Nothing
         End If
-        i = i + 1
+        mintDetailCnt = mintDetailCnt + 1
 
     End Sub
 
@@ -572,7 +573,7 @@ Public Class RptSK5033_Out
 
         'データテーブル設定
         '項目,的,開始,的,終了
-        Call subdtbTilet_New_Set(dtbTitle)
+        Call subdtbTitle_New_Set(dtbTitle)
 
         'インクリメント
         intJ = -1
@@ -717,7 +718,7 @@ Public Class RptSK5033_Out
     ''' Defines the filter-row schema. The defaults give an empty To and a TOFLAG of 0 to any row
     ''' whose branch does not set them, so such rows print only the From value.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         '項目,的,開始,的,終了
         dtbtitle.Clear()

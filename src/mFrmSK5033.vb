@@ -435,12 +435,12 @@ Public Class mFrmSK5033
 
     Private Sub subCommand_処理()
         '処理タイプ = 0 or 1 or 2 or 3
-        If gudtCommandData(1).mstrConnand = "" Then
+        If gudtCommandData(1).mstrCommand = "" Then
             ' The first command-line field picks the processing type. A blank field gives 0, and
             ' Val of non-numeric text also gives 0.
             gint処理タイプ = 0
         Else
-            gint処理タイプ = CInt(Val(gudtCommandData(1).mstrConnand))
+            gint処理タイプ = CInt(Val(gudtCommandData(1).mstrCommand))
         End If
 
     End Sub
@@ -789,15 +789,15 @@ Public Class mFrmSK5033
         For intj = intFrom To intUpper
             Select Case intj
                 Case 0
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case 1
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case 2
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case 3
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case 4
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next
 

@@ -179,7 +179,7 @@ Public Module modSK5033
 
     ''' <summary>起動引数(1～5)</summary>
     Public Structure udtCommandData
-        Dim mstrConnand As String
+        Dim mstrCommand As String
     End Structure
 
     Public gudt項目Data(24) As udt項目Data
