@@ -1,6 +1,6 @@
 ''' <summary>
-''' Report over gdtbMain, grouped by product category. Each detail row shows the input side, the
-''' finished side or both, according to the TYPE column. The header lists the dialog's filters and
+''' Report over gdtbMain, grouped by product category. Each detail row shows the order side, the
+''' receipt side or both, according to the TYPE column. The header lists the dialog's filters and
 ''' options, and progress is pushed to gFrmプリント範囲.
 ''' </summary>
 Public Class RptSK5033_Out
@@ -372,7 +372,7 @@ Public Class RptSK5033_Out
         Me.Fields("HKNAME").Value = CStr(Row_M.Item("HKNAME"))
         Me.Fields("HINFLAG").Value = CInt(Row_M.Item("HINFLAG"))
 
-        ' TYPE 0 fills both sides, 1 only the input side and 2 only the finished side. Any other
+        ' TYPE 0 fills both sides, 1 only the order side and 2 only the receipt side. Any other
         ' value leaves every side label hidden, so only the category name prints. Nothing clears
         ' Fields between rows, so values not assigned in a branch keep what the previous row set.
         Select Case intType
@@ -439,9 +439,9 @@ Public Class RptSK5033_Out
                 Me.Fields("HUKEI").Value = Format(decHUkei, "#,##0")
                 Me.Fields("HDENP").Value = Format(CInt(Row_M.Item("HDENP")), "#0")
                 Me.Fields("HNDATE").Value = Format(CInt(Row_M.Item("HNDATE")), "0000/00/00")
-                ' The finished-side quantity and amount fields are forced to "0" because nothing
+                ' The receipt-side quantity and amount fields are forced to "0" because nothing
                 ' clears them between rows. Otherwise they would still hold the previous row's
-                ' values. SUKIN, SDENP and the finished-side names are not reset and only stay out
+                ' values. SUKIN, SDENP and the receipt-side names are not reset and only stay out
                 ' of view through the hidden labels.
                 Me.Fields("SKOSU").Value = "0"
                 Me.Fields("SUKEI").Value = "0"
@@ -471,7 +471,7 @@ Public Class RptSK5033_Out
                 Me.Fields("SDKEI").Value = Format(decSDkei, "#,##0")
                 Me.Fields("SDENP").Value = Format(CInt(Row_M.Item("SDENP")), "#0")
 
-                ' Mirror of TYPE 1: the input-side quantity and amounts are zeroed so values from
+                ' Mirror of TYPE 1: the order-side quantity and amounts are zeroed so values from
                 ' an earlier row cannot carry into this one.
                 Me.Fields("HKOSU").Value = "0"
                 Me.Fields("HUKEI").Value = "0"
@@ -514,7 +514,7 @@ Public Class RptSK5033_Out
 #Region " 品種区分"
 
     ''' <summary>
-    ''' Category footer. It adds the input and finished amount totals and divides the HDKEI/SDKEI
+    ''' Category footer. It adds the order and receipt amount totals and divides the HDKEI/SDKEI
     ''' totals by them. For example, SHUKEI 3,000 + SSUKEI 1,000 = 4,000, and SHDKEI 1,800 + SSDKEI
     ''' 600 = 2,400, giving a ratio of 0.6 (a fraction, not multiplied by 100).
     ''' </summary>

@@ -25,7 +25,6 @@ Public Class mFrmSK5033
     '''''<summary>GID用定義</summary>
     '''''<remarks>複雑な表現が必要になると使用する</remarks>
     Private mstr画面定義_File As String = "\INI\SK5033_発注進行表.xml"
-    '1Expansion
     Private mstrXml画面定義_File As String
     ''' <summary>
     ''' Encoding used for both reading and writing the definition file.
@@ -83,7 +82,6 @@ Public Class mFrmSK5033
     Private mdecRec_Cnt_M As Decimal = 0            '明細1の件数取得
     Private mdecRec_Cnt_T As Decimal = 0            '明細2の件数取得
 
-    '2Expansion
     Private mTxtBox As NnsTextBox.NnsTextBox '備品コードテキストボックス
     Private mintTag As Integer
     Private mstrCommand As String
@@ -760,8 +758,8 @@ Public Class mFrmSK5033
             gudt項目Data(intj).mintToTxtFlag = 0
         End If
         If intI = 16 Then
-            gudt項目Data(intj).mstrInitFrom = CStr(strData(13))
-            gudt項目Data(intj).mstrInitTo = (strData(14).Trim)
+            gudt項目Data(intj).mstrInitFrom = strData(13)
+            gudt項目Data(intj).mstrInitTo = strData(14).Trim
         Else
             gudt項目Data(intj).mlngInitFrom = CLng(strData(13))
             gudt項目Data(intj).mlngInitTo = CLng(strData(14))
@@ -2105,9 +2103,7 @@ Public Class mFrmSK5033
 
                             End If
                         Else
-                            With gobjCommDB
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            End With
+                            gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
                             .CntFP.cntsubFP_Disp(5)
                         End If
 
@@ -2888,48 +2884,46 @@ Public Class mFrmSK5033
         Fnc仕入データ取得_Go = True
 
         With gFrmモニター明細
-            With gFrmモニター明細
-                '共通パラメーター設定
-                Call .subPara_new()
+            '共通パラメーター設定
+            Call .subPara_new()
 
-                .gintBaraType = 0                                           '明細データを使用する場合はセット
+            .gintBaraType = 0                                           '明細データを使用する場合はセット
 
-                .gintTABLE = 36
+            .gintTABLE = 36
 
-                .gblnGeT明細 = True                                          '明細データを使用する場合はセット
+            .gblnGeT明細 = True                                          '明細データを使用する場合はセット
 
-                Call sub集計明細_共通項目作成()
+            Call sub集計明細_共通項目作成()
 
-                .gPara基本(1).blnWhereFlag = True
-                .gPara基本(1).lngFrom = gintDate_S
-                .gPara基本(1).lngTo = gintDate_E
+            .gPara基本(1).blnWhereFlag = True
+            .gPara基本(1).lngFrom = gintDate_S
+            .gPara基本(1).lngTo = gintDate_E
 
-                .gPara取得M(41).blnGetFlag = True
-                .gPara取得M(13).blnGetFlag = True
-                .gPara取得M(2).blnGetFlag = True
-                .gPara取得M(9).blnGetFlag = True
-                .gPara取得M(10).blnGetFlag = True
-                .gPara取得M(20).blnGetFlag = True
+            .gPara取得M(41).blnGetFlag = True
+            .gPara取得M(13).blnGetFlag = True
+            .gPara取得M(2).blnGetFlag = True
+            .gPara取得M(9).blnGetFlag = True
+            .gPara取得M(10).blnGetFlag = True
+            .gPara取得M(20).blnGetFlag = True
 
-                .gPara取得M(24).blnGetFlag = True
-                .gPara取得M(21).blnGetFlag = True
+            .gPara取得M(24).blnGetFlag = True
+            .gPara取得M(21).blnGetFlag = True
 
-                .gPara取得M(50).blnGetFlag = True
-                .gPara取得M(51).blnGetFlag = True
+            .gPara取得M(50).blnGetFlag = True
+            .gPara取得M(51).blnGetFlag = True
 
-                .gPara取得M(52).blnGetFlag = True
-                .gPara取得M(3).blnGetFlag = True
-                .gPara取得M(15).blnGetFlag = True
+            .gPara取得M(52).blnGetFlag = True
+            .gPara取得M(3).blnGetFlag = True
+            .gPara取得M(15).blnGetFlag = True
 
-                .gdtbOutTableM.Clear()
+            .gdtbOutTableM.Clear()
 
 
-                .ShowDialog()
+            .ShowDialog()
 
-                mdecRec_Cnt = mdecRec_Cnt + .gdtbOutTableM.Rows.Count
+            mdecRec_Cnt = mdecRec_Cnt + .gdtbOutTableM.Rows.Count
 
-                Call subdtbM_To_Sub_S(.gdtbOutTableM)
-            End With
+            Call subdtbM_To_Sub_S(.gdtbOutTableM)
         End With
 
 
