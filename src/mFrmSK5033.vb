@@ -630,11 +630,7 @@ Public Class mFrmSK5033
     ''' Layout: 1 flag, 2 group caption, 3–6 position and size. Then eight repeats of flag, X, Y and
     ''' caption start at fields 7, 11 and so on up to 35. CBool accepts "0" and "1".
     ''' </summary>
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intj As Integer
-
-
-        intj = intI
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intj As Integer)
 
         gudtチェックボックス項目Data(intj).mintFlag = CInt(strData(1))
         gudtチェックボックス項目Data(intj).mstrGbxNm = strData(2)
@@ -682,11 +678,7 @@ Public Class mFrmSK5033
     ''' Same 39-field layout as the check boxes. A leading full-width space before the placeholder
     ''' is harmless because field 0 is skipped.
     ''' </summary>
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intj As Integer
-
-
-        intj = intI
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intj As Integer)
 
         gudtラジオボックス項目Data(intj).mintFlag = CInt(strData(1))
         gudtラジオボックス項目Data(intj).mstrGbxNm = strData(2)
@@ -735,11 +727,7 @@ Public Class mFrmSK5033
     ''' Slot 16 keeps From/To as text; every other slot converts them with CLng, so non-numeric text
     ''' throws.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intj As Integer
-
-
-        intj = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intj As Integer)
 
         gudt項目Data(intj).mstrName = strData(1)
         gudt項目Data(intj).mintFlag = CInt(strData(2))
@@ -757,7 +745,7 @@ Public Class mFrmSK5033
         Else
             gudt項目Data(intj).mintToTxtFlag = 0
         End If
-        If intI = 16 Then
+        If intj = 16 Then
             gudt項目Data(intj).mstrInitFrom = strData(13)
             gudt項目Data(intj).mstrInitTo = strData(14).Trim
         Else
@@ -804,11 +792,7 @@ Public Class mFrmSK5033
     ''' <summary>
     ''' Copies report header names 1–30. Field 0 is skipped.
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intj As Integer
-
-
-        intj = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intj As Integer)
 
         gudt帳票ヘッダー項目Data(intj).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(intj).mstrHeaderNm2 = strData(2)
