@@ -111,10 +111,11 @@ Public Class 帳票Tests
     End Sub
 
     Private Function fncPdfText(ByVal strFile As String) As String
-        Dim psi As New ProcessStartInfo("pdftotext", """" & strFile & """ -")
+        Dim psi As New ProcessStartInfo("pdftotext", "-enc UTF-8 """ & strFile & """ -")
 
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
+        psi.StandardOutputEncoding = System.Text.Encoding.UTF8
         Using prc As Process = Process.Start(psi)
             Return prc.StandardOutput.ReadToEnd()
         End Using

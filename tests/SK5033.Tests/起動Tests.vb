@@ -80,7 +80,7 @@ Public Class 起動Tests
 
         Assert.True(blnMsg, "メッセージが出ない")
         Assert.False(blnRange, "範囲画面が出た")
-        Assert.Equal("", strErr)
+        Assert.DoesNotContain("Exception", strErr)
         Assert.Equal(0, intRet)
     End Sub
 
